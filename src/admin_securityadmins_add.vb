@@ -113,6 +113,14 @@ Public Class admin_securityadmins_add
         ViewDetailsButton.Enabled = Not SearchingForUsers
     End Sub
 
+    ''' <summary>
+    ''' Mono marks a disabled ImageButton with the aspNetDisabled class alone; the attribute disables
+    ''' it in the browser too.
+    ''' </summary>
+    Protected Sub Page_PreRender(sender As Object, e As EventArgs) Handles Me.PreRender
+        If ViewDetailsButton.Enabled Then ViewDetailsButton.Attributes.Remove("disabled") Else ViewDetailsButton.Attributes("disabled") = "disabled"
+    End Sub
+
     Protected Sub ViewDetailsButton_Click(sender As Object, e As ImageClickEventArgs) Handles ViewDetailsButton.Click
         Dim group As RadListBoxItem = SearchResultsListBox.SelectedItems.FirstOrDefault()
         If group Is Nothing Then Return
