@@ -12,14 +12,8 @@ Namespace Telerik.Web.UI
     End Enum
 
     Public Class RadComboBox
-        Inherits RadWebControl
-        Implements IPostBackDataHandler
+        Inherits RadSelectControl(Of RadComboBoxItem, RadComboBoxItemCollection)
 
-        Public Sub New()
-            MyBase.New(HtmlTextWriterTag.Select)
-        End Sub
-
-        Public ReadOnly Property Items As New RadComboBoxItemCollection()
         Public Property MaxHeight As Unit
         Public Property DropDownWidth As Unit
         Public Property NoWrap As Boolean
@@ -39,32 +33,18 @@ Namespace Telerik.Web.UI
             End Get
         End Property
 
-        Protected Overrides Function SaveViewState() As Object
-            Return SelectItems.Save(MyBase.SaveViewState(), Items)
-        End Function
-
-        Protected Overrides Sub LoadViewState(savedState As Object)
-            MyBase.LoadViewState(savedState.First)
-            SelectItems.Load(savedState, Items)
-        End Sub
-
         Protected Overrides Sub AddAttributesToRender(writer As HtmlTextWriter)
-            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID)
             If AutoPostBack Then writer.AddAttribute(HtmlTextWriterAttribute.Onchange, Page.ClientScript.GetPostBackEventReference(Me, ""))
             MyBase.AddAttributesToRender(writer)
         End Sub
 
-        Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
-            SelectItems.RenderOptions(writer, Items)
-        End Sub
-
-        Public Function LoadPostData(postDataKey As String, postCollection As NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
+        Public Overrides Function LoadPostData(postDataKey As String, postCollection As NameValueCollection) As Boolean
             Dim before As String = SelectedValue
-            SelectItems.SelectPosted(Items, postCollection.GetValues(postDataKey))
+            MyBase.LoadPostData(postDataKey, postCollection)
             Return SelectedValue <> before
         End Function
 
-        Public Sub RaisePostDataChangedEvent() Implements IPostBackDataHandler.RaisePostDataChangedEvent
+        Public Overrides Sub RaisePostDataChangedEvent()
             RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
         End Sub
     End Class

@@ -1,6 +1,8 @@
 ' Stand-in for the commercial Telerik.Web.UI library (Telerik UI for ASP.NET AJAX), which no registry
 ' serves. Only what the page uses: base classes and the items of the list controls.
 
+Imports System.Collections.Specialized
+
 Namespace Telerik.Web.UI
     ''' <summary>
     ''' Base of the stand-in's visible controls. Skin is kept but not drawn: the controls render as
@@ -71,29 +73,44 @@ Namespace Telerik.Web.UI
     End Class
 
     ''' <summary>
-    ''' What the two select-based controls share: their items live in view state as text and value
-    ''' pairs, the post selects them, and they render as option elements.
+    ''' What the two select-based controls share: their items and selection live in view state, each
+    ''' post selects them anew, and they render as a select's options.
     ''' </summary>
-    Friend Module SelectItems
-        Function Save(baseState As Object, items As IEnumerable(Of ControlItem)) As Object
-            Return New Pair(baseState, items.SelectMany(Function(i) {i.Text, i.Value}).ToArray())
+    Public MustInherit Class RadSelectControl(Of TItem As {ControlItem, New}, TCollection As {List(Of TItem), New})
+        Inherits RadWebControl
+        Implements IPostBackDataHandler
+
+        Protected Sub New()
+            MyBase.New(HtmlTextWriterTag.Select)
+        End Sub
+
+        Public ReadOnly Property Items As New TCollection()
+
+        Protected Overrides Function SaveViewState() As Object
+            Return New Pair(MyBase.SaveViewState(), Items.SelectMany(Function(i) {i.Text, i.Value, If(i.Selected, "1", "")}).ToArray())
         End Function
 
-        Sub Load(Of T As {ControlItem, New})(pair As Pair, items As List(Of T))
-            Dim pairs As String() = pair.Second
-            For i As Integer = 0 To pairs.Length - 1 Step 2
-                items.Add(New T() With {.Text = pairs(i), .Value = pairs(i + 1)})
+        Protected Overrides Sub LoadViewState(savedState As Object)
+            MyBase.LoadViewState(savedState.First)
+            Dim fields As String() = savedState.Second
+            For i As Integer = 0 To fields.Length - 1 Step 3
+                Items.Add(New TItem() With {.Text = fields(i), .Value = fields(i + 1), .Selected = fields(i + 2) <> ""})
             Next
         End Sub
 
-        Sub SelectPosted(items As IEnumerable(Of ControlItem), posted As String())
-            For Each item In items
-                item.Selected = posted IsNot Nothing AndAlso posted.Contains(item.Value)
-            Next
+        ''' <summary>A select with nothing chosen posts nothing: this has LoadPostData clear it then too.</summary>
+        Protected Overrides Sub OnPreRender(e As EventArgs)
+            MyBase.OnPreRender(e)
+            Page.RegisterRequiresPostBack(Me)
         End Sub
 
-        Sub RenderOptions(writer As HtmlTextWriter, items As IEnumerable(Of ControlItem))
-            For Each item In items
+        Protected Overrides Sub AddAttributesToRender(writer As HtmlTextWriter)
+            writer.AddAttribute(HtmlTextWriterAttribute.Name, UniqueID)
+            MyBase.AddAttributesToRender(writer)
+        End Sub
+
+        Protected Overrides Sub RenderContents(writer As HtmlTextWriter)
+            For Each item In Items
                 writer.WriteBeginTag("option")
                 writer.WriteAttribute("value", item.Value, True)
                 If item.Selected Then writer.WriteAttribute("selected", "selected")
@@ -102,5 +119,16 @@ Namespace Telerik.Web.UI
                 writer.WriteEndTag("option")
             Next
         End Sub
-    End Module
+
+        Public Overridable Function LoadPostData(postDataKey As String, postCollection As NameValueCollection) As Boolean Implements IPostBackDataHandler.LoadPostData
+            Dim posted As String() = If(postCollection.GetValues(postDataKey), New String() {})
+            For Each item In Items
+                item.Selected = posted.Contains(item.Value)
+            Next
+            Return False
+        End Function
+
+        Public Overridable Sub RaisePostDataChangedEvent() Implements IPostBackDataHandler.RaisePostDataChangedEvent
+        End Sub
+    End Class
 End Namespace
