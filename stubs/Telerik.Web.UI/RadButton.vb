@@ -11,7 +11,7 @@ Namespace Telerik.Web.UI
         End Sub
 
         Public Property Text As String
-        Public Property CausesValidation As Boolean = True
+        Public Property CausesValidation As Boolean
 
         Public Event Click As EventHandler
 
@@ -23,7 +23,6 @@ Namespace Telerik.Web.UI
         End Sub
 
         Public Sub RaisePostBackEvent(eventArgument As String) Implements IPostBackEventHandler.RaisePostBackEvent
-            If CausesValidation Then Page.Validate()
             RaiseEvent Click(Me, EventArgs.Empty)
         End Sub
     End Class
