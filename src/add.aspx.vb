@@ -57,13 +57,11 @@ Namespace ASP
         End Property
 
         Private Function BuildDocTypeLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html>" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf)
-            Return literal
+            Return New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html>" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf)
         End Function
 
         Private Function BuildStyleLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & vbCrLf & "<style type=""text/css"">" & vbCrLf & ".loadingImage" & vbCrLf & "{" & vbCrLf & "    float: left;" & vbCrLf & "    padding-top: 5px;" & vbCrLf & "    padding-left: 5px;" & vbCrLf & "}" & vbCrLf & ".style1" & vbCrLf & "    {" & vbCrLf & "        height: 25px;" & vbCrLf & "        width: 25px;" & vbCrLf & "    }" & vbCrLf & "</style>" & vbCrLf)
-            Return literal
+            Return New LiteralControl(vbCrLf & vbCrLf & "<style type=""text/css"">" & vbCrLf & ".loadingImage" & vbCrLf & "{" & vbCrLf & "    float: left;" & vbCrLf & "    padding-top: 5px;" & vbCrLf & "    padding-left: 5px;" & vbCrLf & "}" & vbCrLf & ".style1" & vbCrLf & "    {" & vbCrLf & "        height: 25px;" & vbCrLf & "        width: 25px;" & vbCrLf & "    }" & vbCrLf & "</style>" & vbCrLf)
         End Function
 
         Private Function BuildStylesheetLink() As HtmlLink
@@ -79,16 +77,14 @@ Namespace ASP
         Private Function BuildScriptsLiteral() As LiteralControl
             ' Written verbatim, so these root-relative paths are not rebased when the application
             ' runs under a virtual directory. jQuery is emitted before the second script.
-            Dim literal As New LiteralControl(vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/jquery-3.4.1.min.js""></script>" & vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/cs_library-8692.min.js""></script>" & vbCrLf)
-            Return literal
+            Return New LiteralControl(vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/jquery-3.4.1.min.js""></script>" & vbCrLf & "<script type=""text/javascript"" src=""/App_JScript/cs_library-8692.min.js""></script>" & vbCrLf)
         End Function
 
         ''' <summary>
         ''' Left empty; setting Page.Title fills this element.
         ''' </summary>
         Private Function BuildTitle() As HtmlTitle
-            Dim title As New HtmlTitle()
-            Return title
+            Return New HtmlTitle()
         End Function
 
         ''' <summary>
@@ -155,13 +151,11 @@ Namespace ASP
         End Function
 
         Private Function BuildBodyOpenLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    ")
         End Function
 
         Private Function BuildFormLeadingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "    ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "    ")
         End Function
 
         Private Function BuildControlRadScriptManager1() As Telerik.Web.UI.RadScriptManager
@@ -175,8 +169,7 @@ Namespace ASP
         End Function
 
         Private Function BuildScriptManagerTrailingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "    ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "    ")
         End Function
 
         Private Function BuildSearchButtonUpdatedMainPanel() As Telerik.Web.UI.AjaxUpdatedControl
@@ -292,13 +285,11 @@ Namespace ASP
         End Function
 
         Private Function BuildOuterContainerLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "     <div id=""outerPageContainer"" class=""outerPageContainer"">" & vbCrLf & "        ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "     <div id=""outerPageContainer"" class=""outerPageContainer"">" & vbCrLf & "        ")
         End Function
 
         Private Function BuildInnerContainerLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "        <div id=""innerPageContainer"" class=""innerPageContainer"" style=""overflow: visible;"">" & vbCrLf & "            <div id=""paddingContainer"" class=""paddingContainer"">" & vbCrLf & "    <div class=""title"">")
-            Return literal
+            Return New LiteralControl(vbCrLf & "        <div id=""innerPageContainer"" class=""innerPageContainer"" style=""overflow: visible;"">" & vbCrLf & "            <div id=""paddingContainer"" class=""paddingContainer"">" & vbCrLf & "    <div class=""title"">")
         End Function
 
         Private Function BuildControlImage2() As Image
@@ -312,13 +303,11 @@ Namespace ASP
         End Function
 
         Private Function BuildTitleTextLiteral() As LiteralControl
-            Dim literal As New LiteralControl("&nbsp;&nbsp;Add New Security Administrator</div> " & vbCrLf & "    <div class=""line"" style=""width: 300px;""></div>  " & vbCrLf & vbCrLf & "       <table cellpadding=""0"" cellspacing=""0"" style=""width: 100%; height: 100%;"">" & vbCrLf & "             <tr>" & vbCrLf & "                <td>" & vbCrLf & "                ")
-            Return literal
+            Return New LiteralControl("&nbsp;&nbsp;Add New Security Administrator</div> " & vbCrLf & "    <div class=""line"" style=""width: 300px;""></div>  " & vbCrLf & vbCrLf & "       <table cellpadding=""0"" cellspacing=""0"" style=""width: 100%; height: 100%;"">" & vbCrLf & "             <tr>" & vbCrLf & "                <td>" & vbCrLf & "                ")
         End Function
 
         Private Function BuildIntroLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                To add new Security Administrators, simply search and select the required Users or Security Groups, and set appropriate Roles as required.<br /><br />" & vbCrLf & "                ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                To add new Security Administrators, simply search and select the required Users or Security Groups, and set appropriate Roles as required.<br /><br />" & vbCrLf & "                ")
         End Function
 
         Private Function BuildControlRadCodeBlock1() As Telerik.Web.UI.RadCodeBlock
@@ -331,8 +320,7 @@ Namespace ASP
         End Function
 
         Private Function BuildSiteLocationLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                </td>" & vbCrLf & "            </tr>" & vbCrLf & "            <tr>" & vbCrLf & "                <td>" & vbCrLf & "                <table cellpadding=""0"" cellspacing=""0"" style=""width: 855px;"">" & vbCrLf & "                <tr><td>" & vbCrLf & "                    <table style=""padding-bottom: 10px;"">" & vbCrLf & "                    <tr>" & vbCrLf & "                        <td style=""width: 75px; vertical-align: top;"">Site Location</td>" & vbCrLf & "                        <td style=""width: 10px; vertical-align: top;"">&nbsp;:&nbsp;</td>" & vbCrLf & "                        <td style=""vertical-align: top;"">" & vbCrLf & "                            ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                </td>" & vbCrLf & "            </tr>" & vbCrLf & "            <tr>" & vbCrLf & "                <td>" & vbCrLf & "                <table cellpadding=""0"" cellspacing=""0"" style=""width: 855px;"">" & vbCrLf & "                <tr><td>" & vbCrLf & "                    <table style=""padding-bottom: 10px;"">" & vbCrLf & "                    <tr>" & vbCrLf & "                        <td style=""width: 75px; vertical-align: top;"">Site Location</td>" & vbCrLf & "                        <td style=""width: 10px; vertical-align: top;"">&nbsp;:&nbsp;</td>" & vbCrLf & "                        <td style=""vertical-align: top;"">" & vbCrLf & "                            ")
         End Function
 
         Private Function BuildControlSites() As Telerik.Web.UI.RadComboBox
@@ -357,8 +345,7 @@ Namespace ASP
         End Function
 
         Private Function BuildSearchLabelCellLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                        </td>" & vbCrLf & "                    </tr>" & vbCrLf & "                    <tr>" & vbCrLf & "                        <td style=""vertical-align: middle;"">")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                        </td>" & vbCrLf & "                    </tr>" & vbCrLf & "                    <tr>" & vbCrLf & "                        <td style=""vertical-align: middle;"">")
         End Function
 
         Private Function BuildControlLabel1() As Label
@@ -371,8 +358,7 @@ Namespace ASP
         End Function
 
         Private Function BuildSearchTextCellLiteral() As LiteralControl
-            Dim literal As New LiteralControl("&nbsp;</td>" & vbCrLf & "                        <td style=""width: 15px; vertical-align: top;"">&nbsp;:&nbsp;</td>" & vbCrLf & "                        <td>")
-            Return literal
+            Return New LiteralControl("&nbsp;</td>" & vbCrLf & "                        <td style=""width: 15px; vertical-align: top;"">&nbsp;:&nbsp;</td>" & vbCrLf & "                        <td>")
         End Function
 
         Private Function BuildControlSearchTextBox() As TextBox
@@ -393,8 +379,7 @@ Namespace ASP
         End Function
 
         Private Function BuildSearchSpacerLiteral() As LiteralControl
-            Dim literal As New LiteralControl("&nbsp;")
-            Return literal
+            Return New LiteralControl("&nbsp;")
         End Function
 
         Private Function BuildControlSearchButton() As ImageButton
@@ -414,8 +399,7 @@ Namespace ASP
         End Function
 
         Private Function BuildSearchForLiteral() As LiteralControl
-            Dim literal As New LiteralControl("</td>" & vbCrLf & "                    </tr>" & vbCrLf & "                    <tr>" & vbCrLf & "                        <td style=""vertical-align: middle;"">Search For</td>" & vbCrLf & "                        <td style=""width: 15px; vertical-align: top;"">&nbsp;:&nbsp;</td>" & vbCrLf & "                        <td>" & vbCrLf & "                            ")
-            Return literal
+            Return New LiteralControl("</td>" & vbCrLf & "                    </tr>" & vbCrLf & "                    <tr>" & vbCrLf & "                        <td style=""vertical-align: middle;"">Search For</td>" & vbCrLf & "                        <td style=""width: 15px; vertical-align: top;"">&nbsp;:&nbsp;</td>" & vbCrLf & "                        <td>" & vbCrLf & "                            ")
         End Function
 
         ''' <summary>
@@ -455,8 +439,7 @@ Namespace ASP
         End Function
 
         Private Function BuildSearchResultsHeaderLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                        </td>" & vbCrLf & "                    </tr>" & vbCrLf & "                   </table>" & vbCrLf & "    " & vbCrLf & "                    <div class=""line"" style=""padding-bottom: 10px; width: 828px;""></div>  " & vbCrLf & vbCrLf & "                </td>" & vbCrLf & "                </tr>" & vbCrLf & "                <tr><td><br />" & vbCrLf & "                <table>" & vbCrLf & "                        <tr>" & vbCrLf & "                            <td style=""width: 240px; vertical-align: top;""><b>Search Results</b>")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                        </td>" & vbCrLf & "                    </tr>" & vbCrLf & "                   </table>" & vbCrLf & "    " & vbCrLf & "                    <div class=""line"" style=""padding-bottom: 10px; width: 828px;""></div>  " & vbCrLf & vbCrLf & "                </td>" & vbCrLf & "                </tr>" & vbCrLf & "                <tr><td><br />" & vbCrLf & "                <table>" & vbCrLf & "                        <tr>" & vbCrLf & "                            <td style=""width: 240px; vertical-align: top;""><b>Search Results</b>")
         End Function
 
         ''' <summary>
@@ -496,13 +479,11 @@ Namespace ASP
         End Function
 
         Private Function BuildSearchResultsPanelLeadingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                            ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                            ")
         End Function
 
         Private Function BuildSearchResultsListLeadingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(" " & vbCrLf & "                                 ")
-            Return literal
+            Return New LiteralControl(" " & vbCrLf & "                                 ")
         End Function
 
         Private Function BuildControlSearchResultsListBox() As Telerik.Web.UI.RadListBox
@@ -521,8 +502,7 @@ Namespace ASP
         End Function
 
         Private Function BuildSearchResultsListTrailingLiteral() As LiteralControl
-            Dim literal As New LiteralControl("   " & vbCrLf & "                            ")
-            Return literal
+            Return New LiteralControl("   " & vbCrLf & "                            ")
         End Function
 
         Private Function BuildControlRadAjaxPanel1() As Telerik.Web.UI.RadAjaxPanel
@@ -540,8 +520,7 @@ Namespace ASP
         End Function
 
         Private Function BuildNewMembersHeaderLiteral() As LiteralControl
-            Dim literal As New LiteralControl(" " & vbCrLf & "                            </td>" & vbCrLf & "                            <td style=""vertical-align: top;"">" & vbCrLf & "                            <table style=""border-width: 0px; vertical-align: top;"" border=""0px"" cellpadding=""0px"" cellspacing=""0px"">" & vbCrLf & "                                <tr>" & vbCrLf & "                                    <td style=""height: 18px; width: 20px; vertical-align: top;""></td>" & vbCrLf & "                                    <td></td>" & vbCrLf & "                                    <td style=""height: 18px; vertical-align: top;""><b>New Security Administrators</b></td>" & vbCrLf & vbTab & "                            </tr>" & vbCrLf & vbTab & "                            <tr>" & vbCrLf & "                                <td>" & vbCrLf & "                                    <div style=""text-align: center;"" >" & vbCrLf & "                                        ")
-            Return literal
+            Return New LiteralControl(" " & vbCrLf & "                            </td>" & vbCrLf & "                            <td style=""vertical-align: top;"">" & vbCrLf & "                            <table style=""border-width: 0px; vertical-align: top;"" border=""0px"" cellpadding=""0px"" cellspacing=""0px"">" & vbCrLf & "                                <tr>" & vbCrLf & "                                    <td style=""height: 18px; width: 20px; vertical-align: top;""></td>" & vbCrLf & "                                    <td></td>" & vbCrLf & "                                    <td style=""height: 18px; vertical-align: top;""><b>New Security Administrators</b></td>" & vbCrLf & vbTab & "                            </tr>" & vbCrLf & vbTab & "                            <tr>" & vbCrLf & "                                <td>" & vbCrLf & "                                    <div style=""text-align: center;"" >" & vbCrLf & "                                        ")
         End Function
 
         Private Function BuildControlAddUserButton() As Telerik.Web.UI.RadButton
@@ -562,8 +541,7 @@ Namespace ASP
         End Function
 
         Private Function BuildMoveButtonsSeparatorLiteral() As LiteralControl
-            Dim literal As New LiteralControl("<br />" & vbCrLf & "                                        ")
-            Return literal
+            Return New LiteralControl("<br />" & vbCrLf & "                                        ")
         End Function
 
         Private Function BuildControlRemoveUserButton() As Telerik.Web.UI.RadButton
@@ -581,13 +559,11 @@ Namespace ASP
         End Function
 
         Private Function BuildNewMembersCellLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                                     </div>" & vbCrLf & "                                </td>" & vbCrLf & "                                <td>&nbsp;</td>" & vbCrLf & "                                <td style=""width: 240px; vertical-align: top;"">" & vbCrLf & "                                    ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                                     </div>" & vbCrLf & "                                </td>" & vbCrLf & "                                <td>&nbsp;</td>" & vbCrLf & "                                <td style=""width: 240px; vertical-align: top;"">" & vbCrLf & "                                    ")
         End Function
 
         Private Function BuildNewMembersListLeadingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(" " & vbCrLf & "                                        ")
-            Return literal
+            Return New LiteralControl(" " & vbCrLf & "                                        ")
         End Function
 
         Private Function BuildControlNewMembersListBox() As Telerik.Web.UI.RadListBox
@@ -606,8 +582,7 @@ Namespace ASP
         End Function
 
         Private Function BuildNewMembersListTrailingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                                    ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                                    ")
         End Function
 
         Private Function BuildControlRadAjaxPanel2() As Telerik.Web.UI.RadAjaxPanel
@@ -624,13 +599,11 @@ Namespace ASP
         End Function
 
         Private Function BuildRolesHeaderLiteral() As LiteralControl
-            Dim literal As New LiteralControl(" " & vbCrLf & "                                </td>" & vbCrLf & vbTab & "                            </tr>" & vbCrLf & "                            </table>" & vbCrLf & "                            </td>" & vbCrLf & "                            <td style=""width: 350px; vertical-align: top; padding-left: 10px;"">" & vbCrLf & "                                <strong>Select Roles</strong>" & vbCrLf & "                                <div style=""width: 320px; height: 364px; padding-top: 5px; overflow-y: auto; border: 1px; border-style:solid; border-color: lightgray;"">" & vbCrLf & "                                ")
-            Return literal
+            Return New LiteralControl(" " & vbCrLf & "                                </td>" & vbCrLf & vbTab & "                            </tr>" & vbCrLf & "                            </table>" & vbCrLf & "                            </td>" & vbCrLf & "                            <td style=""width: 350px; vertical-align: top; padding-left: 10px;"">" & vbCrLf & "                                <strong>Select Roles</strong>" & vbCrLf & "                                <div style=""width: 320px; height: 364px; padding-top: 5px; overflow-y: auto; border: 1px; border-style:solid; border-color: lightgray;"">" & vbCrLf & "                                ")
         End Function
 
         Private Function BuildRolesTreeLeadingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(" " & vbCrLf & "                                " & vbCrLf & "                                    ")
-            Return literal
+            Return New LiteralControl(" " & vbCrLf & "                                " & vbCrLf & "                                    ")
         End Function
 
         Private Function BuildPsAccountDiscoveryNode() As Telerik.Web.UI.RadTreeNode
@@ -1187,8 +1160,7 @@ Namespace ASP
         End Function
 
         Private Function BuildRolesTreeTrailingLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                                            ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                                            ")
         End Function
 
         Private Function BuildControlRadAjaxPanel3() As Telerik.Web.UI.RadAjaxPanel
@@ -1205,8 +1177,7 @@ Namespace ASP
         End Function
 
         Private Function BuildStatusRowLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & vbCrLf & "                                    </div>" & vbCrLf & "                            </td>" & vbCrLf & "                        </tr>" & vbCrLf & "                    </table>" & vbCrLf & "                </td>" & vbCrLf & "                </tr>" & vbCrLf & "                <tr><td>" & vbCrLf & "                <table style=""width: 828px; padding-top: 3px;"">" & vbCrLf & "                   <tr><td><div style=""text-align: left"">")
-            Return literal
+            Return New LiteralControl(vbCrLf & vbCrLf & "                                    </div>" & vbCrLf & "                            </td>" & vbCrLf & "                        </tr>" & vbCrLf & "                    </table>" & vbCrLf & "                </td>" & vbCrLf & "                </tr>" & vbCrLf & "                <tr><td>" & vbCrLf & "                <table style=""width: 828px; padding-top: 3px;"">" & vbCrLf & "                   <tr><td><div style=""text-align: left"">")
         End Function
 
         ''' <summary>
@@ -1222,13 +1193,11 @@ Namespace ASP
         End Function
 
         Private Function BuildButtonsCellLiteral() As LiteralControl
-            Dim literal As New LiteralControl("</div></td>" & vbCrLf & "                   <td><div style=""text-align: right"">" & vbCrLf & "                    ")
-            Return literal
+            Return New LiteralControl("</div></td>" & vbCrLf & "                   <td><div style=""text-align: right"">" & vbCrLf & "                    ")
         End Function
 
         Private Function BuildSaveTextLiteral() As LiteralControl
-            Dim literal As New LiteralControl("Save")
-            Return literal
+            Return New LiteralControl("Save")
         End Function
 
         ''' <summary>
@@ -1247,13 +1216,11 @@ Namespace ASP
         End Function
 
         Private Function BuildButtonsSeparatorLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                    ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                    ")
         End Function
 
         Private Function BuildCancelTextLiteral() As LiteralControl
-            Dim literal As New LiteralControl("Cancel")
-            Return literal
+            Return New LiteralControl("Cancel")
         End Function
 
         Private Function BuildControlCancelButton() As LinkButton
@@ -1269,8 +1236,7 @@ Namespace ASP
         End Function
 
         Private Function BuildTableCloseLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "                    </div>" & vbCrLf & "                       </td>" & vbCrLf & "                   </tr>" & vbCrLf & "                </table>" & vbCrLf & "                </td>" & vbCrLf & "            </tr>" & vbCrLf & "                </table>" & vbCrLf & "                </td></tr>" & vbCrLf & "        </table>" & vbCrLf & "          ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "                    </div>" & vbCrLf & "                       </td>" & vbCrLf & "                   </tr>" & vbCrLf & "                </table>" & vbCrLf & "                </td>" & vbCrLf & "            </tr>" & vbCrLf & "                </table>" & vbCrLf & "                </td></tr>" & vbCrLf & "        </table>" & vbCrLf & "          ")
         End Function
 
         Private Function BuildControlloadingImage1() As Image
@@ -1300,8 +1266,7 @@ Namespace ASP
         End Function
 
         Private Function BuildLoadingPanelsSeparatorLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "          ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "          ")
         End Function
 
         Private Function BuildControlloadingImage2() As Image
@@ -1332,8 +1297,7 @@ Namespace ASP
         ''' closed by BuildOuterContainerCloseLiteral.
         ''' </summary>
         Private Function BuildContainersCloseLiteral() As LiteralControl
-            Dim literal As New LiteralControl("      " & vbCrLf & "       </div>" & vbCrLf & "            </div>" & vbCrLf & "      ")
-            Return literal
+            Return New LiteralControl("      " & vbCrLf & "       </div>" & vbCrLf & "            </div>" & vbCrLf & "      ")
         End Function
 
         ''' <summary>
@@ -1395,8 +1359,7 @@ Namespace ASP
         End Function
 
         Private Function BuildOuterContainerCloseLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "    </div>" & vbCrLf & "    ")
-            Return literal
+            Return New LiteralControl(vbCrLf & "    </div>" & vbCrLf & "    ")
         End Function
 
         ''' <summary>
@@ -1419,8 +1382,7 @@ Namespace ASP
         End Function
 
         Private Function BuildDocumentCloseLiteral() As LiteralControl
-            Dim literal As New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>")
-            Return literal
+            Return New LiteralControl(vbCrLf & "</body>" & vbCrLf & "</html>")
         End Function
 
         ''' <summary>
