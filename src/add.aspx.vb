@@ -31,14 +31,9 @@ Namespace ASP
                 ' Loaded once. RenderRadCodeBlock2 later writes byte ranges of this resource by
                 ' offset and size.
                 stringResource = Me.ReadStringResource()
-                ' An upper bound of 1 gives two slots: one for the markup file and one for its
-                ' code file.
-                Dim dependencies As String() = New String(1) {}
-                dependencies(0) = "~/admin/securityadmins/add.aspx"
-                dependencies(1) = "~/admin/securityadmins/add.aspx.vb"
-                ' The wrapped list is built once and attached to each instance in
-                ' FrameworkInitialize.
-                fileDependencies = Me.GetWrappedFileDependencies(dependencies)
+                ' The markup file and its code file. The wrapped list is built once and attached
+                ' to each instance in FrameworkInitialize.
+                fileDependencies = Me.GetWrappedFileDependencies(New String() {"~/admin/securityadmins/add.aspx", "~/admin/securityadmins/add.aspx.vb"})
                 initialized = True
             End If
             ' ScriptTimeout is in seconds, so 30000000 is about 347 days (30000000 / 86400 ≈
@@ -1144,14 +1139,8 @@ Namespace ASP
             ' MultipleSelect governs node highlighting only. Checked state from CheckBoxes is
             ' separate, and any number of nodes can be checked.
             tree.MultipleSelect = False
-            ' An upper bound of 3 gives four font names, which the browser tries in the order
-            ' listed.
-            Dim fontNames As String() = New String(3) {}
-            fontNames(0) = "'Segoe UI'"
-            fontNames(1) = "Tahoma"
-            fontNames(2) = "arial"
-            fontNames(3) = "sans-serif"
-            tree.Font.Names = fontNames
+            ' The browser tries these font names in the order listed.
+            tree.Font.Names = New String() {"'Segoe UI'", "Tahoma", "arial", "sans-serif"}
             tree.Font.Size = New FontUnit(New Unit(13.0, UnitType.Pixel))
             BuildRoleRootNodes(tree.Nodes)
             BuildCollapseAnimation(tree.CollapseAnimation)
