@@ -490,7 +490,7 @@ Namespace ASP
             listBox.Width = New Unit(240.0, UnitType.Pixel)
             listBox.Skin = "Metro"
             ' Multiple selection lets several results move in one click. Ascending sort keeps the
-            ' items ordered as they are added.
+            ' items in alphabetical order.
             listBox.SelectionMode = Telerik.Web.UI.ListBoxSelectionMode.Multiple
             listBox.Sort = Telerik.Web.UI.RadListBoxSort.Ascending
             Return listBox
