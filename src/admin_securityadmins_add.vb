@@ -74,7 +74,7 @@ Public Class admin_securityadmins_add
             StatusLabel.Text = "Status: "
         Else
             For Each row In Query("SELECT SiteLocation, SiteID FROM SiteLocations ORDER BY SiteLocation")
-                Sites.Items.Add(New RadComboBoxItem(row(0), row(1).ToString()))
+                Sites.Items.Add(New RadComboBoxItem With {.Text = row(0), .Value = row(1).ToString()})
             Next
         End If
     End Sub
@@ -101,7 +101,7 @@ Public Class admin_securityadmins_add
         End If
         SearchResultsListBox.Items.Clear()
         For Each row In rows
-            SearchResultsListBox.Items.Add(New RadListBoxItem(row(0), row(1)))
+            SearchResultsListBox.Items.Add(New RadListBoxItem With {.Text = row(0), .Value = row(1)})
         Next
     End Sub
 

@@ -42,14 +42,6 @@ Namespace Telerik.Web.UI
 
     Public Class RadComboBoxItem
         Inherits ControlItem
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(text As String, value As String)
-            Me.Text = text
-            Me.Value = value
-        End Sub
     End Class
 
     Public Class RadComboBoxItemCollection
@@ -58,14 +50,6 @@ Namespace Telerik.Web.UI
 
     Public Class RadListBoxItem
         Inherits ControlItem
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(text As String, value As String)
-            Me.Text = text
-            Me.Value = value
-        End Sub
     End Class
 
     Public Class RadListBoxItemCollection
